@@ -57,8 +57,6 @@ Public Class ExceptionBlock
                 litError.Text = "<p>An Internet error occurred while uploading the file.</p>"
             Catch Exc As Exception
                 litError.Text = "<p>The following error occurred:</p>" & Exc.Message & "<br>"
-            Finally
-                filUpload.Value = ""
             End Try
 
         End Sub
