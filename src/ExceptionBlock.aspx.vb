@@ -46,7 +46,7 @@ Public Class ExceptionBlock
                 If filUpload.PostedFile.ContentLength = 0 Then
                     Throw New FileNotFoundException()
                 End If
-                filUpload.PostedFile.SaveAs(Request.MapPath(Request.ApplicationPath) & "\" & strName)
+                filUpload.PostedFile.SaveAs(Request.MapPath(Request.ApplicationPath) & "\App_Data\" & strName)
                 lstFiles.Items.Add(strName)
                 lstFiles.SelectedIndex = 0
             Catch FileNotThereExc As FileNotFoundException

@@ -1,10 +1,12 @@
 Imports System.IO
+Imports System.Net
 Imports System.Net.Http
 
 Public Class PageTests
     Implements IClassFixture(Of Site)
 
     Private ReadOnly Client As HttpClient = Site.Browser()
+    Private Shared ReadOnly Uploads As String = Path.Combine(Site.Root, "src", "App_Data")
 
     Private Shared Function Press(Button As String) As MultipartFormDataContent
         Return New MultipartFormDataContent From {{New StringContent(Button), Button}}
@@ -38,11 +40,12 @@ Public Class PageTests
             Next
             For Each Name As String In Names
                 Assert.Contains(">" & Name & "</option>", Page)
-                Assert.Equal("text of " & Name, File.ReadAllText(Path.Combine(Site.Root, "src", Name)))
+                Assert.Equal("text of " & Name, File.ReadAllText(Path.Combine(Uploads, Name)))
+                Assert.Equal(HttpStatusCode.NotFound, (Await Client.GetAsync("App_Data/" & Name)).StatusCode)
             Next
         Finally
             For Each Name As String In Names
-                File.Delete(Path.Combine(Site.Root, "src", Name))
+                File.Delete(Path.Combine(Uploads, Name))
             Next
         End Try
     End Function
@@ -50,7 +53,7 @@ Public Class PageTests
     <Fact>
     Public Async Function ExceptionBlockTurnsEachFailureIntoAMessage() As Task
         Dim Page As String = Await Client.GetStringAsync("ExceptionBlock.aspx")
-        Dim Empty As String = Path.Combine(Site.Root, "src", "empty.txt")
+        Dim Empty As String = Path.Combine(Uploads, "empty.txt")
         Try
             Page = Await Upload(Page, "empty.txt", "")
             Assert.Contains("<p>The file does not exist.</p>", Page)
@@ -59,9 +62,14 @@ Public Class PageTests
             File.Delete(Empty)
         End Try
 
-        ' The site's bin folder stands where the file would go.
-        Page = Await Upload(Page, "bin", "text")
-        Assert.Contains("<p>The following error occurred:</p>", Page)
-        Assert.DoesNotContain("</option>", Page)
+        ' A folder stands where the file would go.
+        Directory.CreateDirectory(Path.Combine(Uploads, "folder"))
+        Try
+            Page = Await Upload(Page, "folder", "text")
+            Assert.Contains("<p>The following error occurred:</p>", Page)
+            Assert.DoesNotContain("</option>", Page)
+        Finally
+            Directory.Delete(Path.Combine(Uploads, "folder"))
+        End Try
     End Function
 End Class
