@@ -21,6 +21,7 @@ Public Class WebForm1
         Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
             ' See if an error exists.
             litError.Text = CType(Session.Item("Error"), String)
+            Session.Remove("Error")
         End Sub
 
         Private Sub butError_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butError.Click
