@@ -1,4 +1,4 @@
-<%@ Page AutoEventWireup="false" Inherits="vbExceptionSnippet.WebForm1" %>
+<%@ Page AutoEventWireup="false" Inherits="vbExceptionSnippet.ErrorEvents" %>
 <html>
 <head><title>ErrorEvents</title></head>
 <body>

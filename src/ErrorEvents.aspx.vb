@@ -1,4 +1,4 @@
-Public Class WebForm1
+Public Class ErrorEvents
         Inherits System.Web.UI.Page
         Protected WithEvents butError As System.Web.UI.WebControls.Button
         Protected WithEvents litError As System.Web.UI.WebControls.Literal
